@@ -1,0 +1,64 @@
+''' <summary>
+''' Starts the program once, as its users start it (its own My.Application start), in a working
+''' folder of its own, and hands Main to the tests.
+''' </summary>
+Public Class ProgramFixture
+    Implements IDisposable
+
+    Public ReadOnly WorkDir As String = Path.Combine(Path.GetTempPath(), "quarivio-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Form As QuariVio.Main
+
+    Public Sub New()
+        Directory.CreateDirectory(WorkDir)
+        Environment.CurrentDirectory = WorkDir
+        Dim Program As New Thread(Sub() GetType(QuariVio.Main).Assembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}}))
+        Program.SetApartmentState(ApartmentState.STA)
+        Program.IsBackground = True
+        Program.Start()
+        Form = WaitFor(Function() Application.OpenForms.OfType(Of QuariVio.Main)().FirstOrDefault(Function(f) f.IsHandleCreated))
+    End Sub
+
+    Public Shared Function WaitFor(Of T)(Found As Func(Of T), Optional Seconds As Integer = 20) As T
+        Dim Until = DateTime.Now.AddSeconds(Seconds)
+        Do
+            Dim Result = Found()
+            If Result IsNot Nothing AndAlso Not Result.Equals(False) Then Return Result
+            If DateTime.Now > Until Then Throw New TimeoutException()
+            Thread.Sleep(50)
+        Loop
+    End Function
+
+    ''' <summary>Runs Code on the program's own thread and returns what it gives.</summary>
+    Public Function UI(Of T)(Code As Func(Of T)) As T
+        Return CType(Form.Invoke(Code), T)
+    End Function
+
+    ''' <summary>Calls one of Main's event handlers, as the event it handles would.</summary>
+    Public Function Handler(Name As String, Args As EventArgs) As Action
+        Dim Method = GetType(QuariVio.Main).GetMethod(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
+        Return Sub() Method.Invoke(Form, New Object() {Form, Args})
+    End Function
+
+    ''' <summary>
+    ''' Starts Action on the program's thread and answers each dialog that it shows, in order, then
+    ''' waits for the action to end.
+    ''' </summary>
+    Public Sub Answering(Action As Action, ParamArray Answers As Action(Of Form)())
+        Dim Running = Form.BeginInvoke(Action)
+        For Each Answer In Answers
+            Dim Dialog = WaitFor(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f IsNot Form AndAlso f.Visible))
+            Dialog.Invoke(Sub() Answer(Dialog))
+            WaitFor(Function() Not Application.OpenForms.Cast(Of Form)().Contains(Dialog))
+        Next
+        Form.EndInvoke(Running)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Form.Invoke(Sub() Form.Close())
+    End Sub
+End Class
+
+<CollectionDefinition("Program")>
+Public Class ProgramCollection
+    Implements ICollectionFixture(Of ProgramFixture)
+End Class
