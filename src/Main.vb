@@ -689,9 +689,6 @@ Public Class Main
                         End If
 
 
-                        'Exit the loop once the page counter has detected the end of file is reached
-                        If FileStream.Position >= FileStream.Length Then Exit For
-
                         ' The page address is the slot base plus 256 per page. For example, sound
                         ' 1, page 2 is 12288 + 512 = 13312 (&H003400).
                         SendPage((SoundCounter) * 12288 + (PageCounter * 256))
@@ -699,8 +696,14 @@ Public Class Main
                         'Write the page to flash
                         WritePage()
 
+                        'Show the bytes sent so far
+                        DataView.Text = PageDump
+
                         'Let the GUI catch up
                         Application.DoEvents()
+
+                        'Exit the loop once the page that reached the end of file is written
+                        If FileStream.Position >= FileStream.Length Then Exit For
                     Next PageCounter
                 End If
 

@@ -33,6 +33,10 @@ Public Class ProgramFixture
         Return CType(Form.Invoke(Code), T)
     End Function
 
+    Public Sub Run(Code As Action)
+        Form.Invoke(Code)
+    End Sub
+
     ''' <summary>Calls one of Main's event handlers, as the event it handles would.</summary>
     Public Function Handler(Name As String, Args As EventArgs) As Action
         Dim Method = GetType(QuariVio.Main).GetMethod(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
