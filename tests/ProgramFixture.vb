@@ -37,10 +37,10 @@ Public Class ProgramFixture
         Form.Invoke(Code)
     End Sub
 
-    ''' <summary>Calls one of Main's event handlers, as the event it handles would.</summary>
-    Public Function Handler(Name As String, Args As EventArgs) As Action
+    ''' <summary>Calls one of Main's methods by name, such as the event handler of a button.</summary>
+    Public Function Calling(Name As String, ParamArray Args As Object()) As Action
         Dim Method = GetType(QuariVio.Main).GetMethod(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
-        Return Sub() Method.Invoke(Form, New Object() {Form, Args})
+        Return Sub() Method.Invoke(Form, Args)
     End Function
 
     ''' <summary>
@@ -57,8 +57,15 @@ Public Class ProgramFixture
         Form.EndInvoke(Running)
     End Sub
 
+    ''' <summary>Types Text into the box of Dialog that has the focus and presses Enter.</summary>
+    Public Shared Sub TypeAndEnter(Dialog As Form, Text As String)
+        Dialog.ActiveControl.Text = Text
+        Dialog.AcceptButton.PerformClick()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Invoke(Sub() Form.Close())
+        Directory.Delete(WorkDir, True)
     End Sub
 End Class
 
