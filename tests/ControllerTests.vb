@@ -80,9 +80,11 @@ Public Class ControllerTests
         Using FarEnd As New FileStream(Path.Combine(P.WorkDir, "controller"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
             Dim Query(4) As Byte
             Dim Have = 0
-            Do While Have < 5
-                Have += FarEnd.Read(Query, Have, 5 - Have)
-            Loop
+            Assert.True(Tasks.Task.Run(Sub()
+                                           Do While Have < 5
+                                               Have += FarEnd.Read(Query, Have, 5 - Have)
+                                           Loop
+                                       End Sub).Wait(TimeSpan.FromSeconds(20)))
             Assert.Equal("$01M" & vbCr, Text.Encoding.ASCII.GetString(Query))
         End Using
         ProgramFixture.WaitFor(Function() Status() = "Not connected")

@@ -11,11 +11,21 @@ Public Class ProgramFixture
     Public Sub New()
         Directory.CreateDirectory(WorkDir)
         Environment.CurrentDirectory = WorkDir
+        ' My.Settings is kept under XDG_DATA_HOME: the tests start from its defaults, not from what
+        ' an earlier run left in the user's own, such as a folder that no longer exists.
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", WorkDir)
         Dim Program As New Thread(Sub() GetType(QuariVio.Main).Assembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}}))
         Program.SetApartmentState(ApartmentState.STA)
         Program.IsBackground = True
         Program.Start()
         Form = WaitFor(Function() Application.OpenForms.OfType(Of QuariVio.Main)().FirstOrDefault(Function(f) f.IsHandleCreated))
+        ' The folders that the dialogs open in, as a user who has used the program has them. With
+        ' none, Mono's dialog opens in the last folder of its own user settings, or on a Desktop
+        ' that may not exist, and then refuses every file typed with "... does not exist".
+        Run(Sub()
+                QuariVio.My.Settings.SoundDir = WorkDir
+                QuariVio.My.Settings.SoundGridDir = WorkDir
+            End Sub)
     End Sub
 
     Public Shared Function WaitFor(Of T)(Found As Func(Of T), Optional Seconds As Integer = 20) As T
@@ -30,12 +40,20 @@ Public Class ProgramFixture
 
     ''' <summary>Runs Code on the program's own thread and returns what it gives.</summary>
     Public Function UI(Of T)(Code As Func(Of T)) As T
-        Return CType(Form.Invoke(Code), T)
+        Return CType(Ended(Form, Form.BeginInvoke(Code)), T)
     End Function
 
     Public Sub Run(Code As Action)
-        Form.Invoke(Code)
+        Ended(Form, Form.BeginInvoke(Code))
     End Sub
+
+    ''' <summary>Waits for code started on the program's thread; fails, rather than hangs, on a dialog that no test answers.</summary>
+    Private Function Ended(Owner As Control, Running As IAsyncResult) As Object
+        If Not Running.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(60)) Then
+            Throw New TimeoutException("Still open: " & String.Join(", ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.Text)))
+        End If
+        Return Owner.EndInvoke(Running)
+    End Function
 
     ''' <summary>Calls one of Main's methods by name, such as the event handler of a button.</summary>
     Public Function Calling(Name As String, ParamArray Args As Object()) As Action
@@ -51,10 +69,10 @@ Public Class ProgramFixture
         Dim Running = Form.BeginInvoke(Action)
         For Each Answer In Answers
             Dim Dialog = WaitFor(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f IsNot Form AndAlso f.Visible))
-            Dialog.Invoke(Sub() Answer(Dialog))
+            Ended(Dialog, Dialog.BeginInvoke(Sub() Answer(Dialog)))
             WaitFor(Function() Not Application.OpenForms.Cast(Of Form)().Contains(Dialog))
         Next
-        Form.EndInvoke(Running)
+        Ended(Form, Running)
     End Sub
 
     ''' <summary>Types Text into the box of Dialog that has the focus and presses Enter.</summary>
@@ -64,7 +82,7 @@ Public Class ProgramFixture
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Form.Invoke(Sub() Form.Close())
+        Run(Sub() Form.Close())
         Directory.Delete(WorkDir, True)
     End Sub
 End Class
