@@ -7,6 +7,7 @@ Public Class ProgramFixture
 
     Public ReadOnly WorkDir As String = Path.Combine(Path.GetTempPath(), "quarivio-" & Guid.NewGuid().ToString("N"))
     Public ReadOnly Form As QuariVio.Main
+    Private ReadOnly Program As New Thread(Sub() GetType(QuariVio.Main).Assembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}}))
 
     Public Sub New()
         Directory.CreateDirectory(WorkDir)
@@ -14,7 +15,6 @@ Public Class ProgramFixture
         ' My.Settings is kept under XDG_DATA_HOME: the tests start from its defaults, not from what
         ' an earlier run left in the user's own, such as a folder that no longer exists.
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", WorkDir)
-        Dim Program As New Thread(Sub() GetType(QuariVio.Main).Assembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}}))
         Program.SetApartmentState(ApartmentState.STA)
         Program.IsBackground = True
         Program.Start()
@@ -83,6 +83,8 @@ Public Class ProgramFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Run(Sub() Form.Close())
+        ' The program saves its settings into WorkDir as it ends.
+        Program.Join(TimeSpan.FromSeconds(20))
         Directory.Delete(WorkDir, True)
     End Sub
 End Class
