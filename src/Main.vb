@@ -537,6 +537,7 @@ Public Class Main
             End If
 
         Catch ex As Exception
+            FileClose(1)
         End Try
     End Sub
 
@@ -1132,6 +1133,7 @@ Public Class Main
                 FileClose(1)
             End If
         Catch ex As Exception
+            FileClose(1)
         End Try
     End Sub
 
@@ -1232,6 +1234,7 @@ Public Class Main
 
 
         Catch ex As Exception
+            FileClose(1)
         End Try
     End Sub
 
@@ -1282,6 +1285,7 @@ Public Class Main
             FileClose(1)
 
         Catch ex As Exception
+            FileClose(1)
         End Try
     End Sub
 

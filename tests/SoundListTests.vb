@@ -98,6 +98,16 @@ Public Class SoundListTests
     End Sub
 
     <Fact>
+    Public Sub AListLongerThanTheGridFillsItsRowsAndLeavesSaveWorking()
+        Dim Rows = Enumerable.Range(1, 40).Select(Function(n) $"Sound {n},s{n}.snd,/sounds/s{n}.snd").ToArray()
+        Dim ListFile = List("long.SGR", {"1.0.0.0 #Sound Filenames File", "40"}.Concat(Rows).ToArray())
+        Dim Saved = Path.Combine(Folder, "saved.SGR")
+        P.Answering(P.Calling("btnLoadNoises_Click", P.Form, EventArgs.Empty), Sub(Dialog) ProgramFixture.TypeAndEnter(Dialog, ListFile))
+        P.Answering(P.Calling("btnSaveNoiseFile_Click", P.Form, EventArgs.Empty), Sub(Dialog) ProgramFixture.TypeAndEnter(Dialog, Saved))
+        Assert.Equal(Rows.Take(32), File.ReadAllLines(Saved).Skip(2))
+    End Sub
+
+    <Fact>
     Public Sub AWrongAccessCodeReturnsToCustomSoundsWhoseTabRestoresTheNarrowLayout()
         Dim Message As String = Nothing
         P.Answering(Sub()
