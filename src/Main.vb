@@ -524,7 +524,7 @@ Public Class Main
                     End If
 
                     Where = InStr(1, Line, ",", CompareMethod.Text)
-                    If Where > 1 Then
+                    If Where > 0 Then
                         DataGridView1.Rows(Row).Cells(2).Value = Microsoft.VisualBasic.Left(Line, Where - 1).Trim()
                         Line = Microsoft.VisualBasic.Right(Line, Line.Length - Where).Trim()
                     End If
@@ -1123,7 +1123,7 @@ Public Class Main
                     End If
 
                     Where = InStr(1, Line, ",", CompareMethod.Text)
-                    If Where > 1 Then
+                    If Where > 0 Then
                         DataGridView2.Rows(Row).Cells(2).Value = Microsoft.VisualBasic.Left(Line, Where - 1).Trim()
                         Line = Microsoft.VisualBasic.Right(Line, Line.Length - Where).Trim()
                     End If
@@ -1223,7 +1223,7 @@ Public Class Main
                 End If
 
                 Where = InStr(1, Line, ",", CompareMethod.Text)
-                If Where > 1 Then
+                If Where > 0 Then
                     DataGridView1.Rows(Row).Cells(2).Value = Microsoft.VisualBasic.Left(Line, Where - 1).Trim()
                     Line = Microsoft.VisualBasic.Right(Line, Line.Length - Where).Trim()
                 End If
@@ -1275,7 +1275,7 @@ Public Class Main
                 End If
 
                 Where = InStr(1, Line, ",", CompareMethod.Text)
-                If Where > 1 Then
+                If Where > 0 Then
                     DataGridView2.Rows(Row).Cells(2).Value = Microsoft.VisualBasic.Left(Line, Where - 1).Trim()
                     Line = Microsoft.VisualBasic.Right(Line, Line.Length - Where).Trim()
                 End If

@@ -80,12 +80,14 @@ Public Class SoundListTests
     <InlineData("btnLoad_Click", "DataGridView1", "Numbers")>
     <InlineData("btnLoadNoises_Click", "DataGridView2", "Rewards")>
     Public Sub LoadFillsTheGridFromAListAndKeepsItsPath(HandlerName As String, GridName As String, KeptAs As String)
-        Dim ListFile = List("loaded.SGR", "1.0.0.0 #Sound Filenames File", " 2 ", "Bell One , bell.snd , /sounds/a,b/bell.snd", "Bell Two,chime.snd,/sounds/chime.snd")
-        Dim Third = Row(GridName, 2)
+        Dim ListFile = List("loaded.SGR", "1.0.0.0 #Sound Filenames File", " 3 ", "Bell One , bell.snd , /sounds/a,b/bell.snd", "Bell Two,chime.snd,/sounds/chime.snd", "Bell Three,,")
+        Dim Fourth = Row(GridName, 3)
         P.Answering(P.Calling(HandlerName, P.Form, EventArgs.Empty), Sub(Dialog) ProgramFixture.TypeAndEnter(Dialog, ListFile))
         Assert.Equal({"Bell One", "bell.snd", "/sounds/a,b/bell.snd"}, Row(GridName, 0))
         Assert.Equal({"Bell Two", "chime.snd", "/sounds/chime.snd"}, Row(GridName, 1))
-        Assert.Equal(Third, Row(GridName, 2))
+        ' A row saved without a file loads without one, so that an upload skips it.
+        Assert.Equal({"Bell Three", "", ""}, Row(GridName, 2))
+        Assert.Equal(Fourth, Row(GridName, 3))
         Assert.Equal(ListFile, Setting(KeptAs))
     End Sub
 
