@@ -32,9 +32,11 @@ Public Class Main
         ' opening the port.
         _SerialPort = New SerialPort
         ' WriteTimeout is in milliseconds, so a write that cannot finish within one second raises
-        ' an exception, which the caller's error path handles.
+        ' an exception, which the caller's error path handles. ReadTimeout bounds the wait for a
+        ' reply in the same way.
         _SerialPort.BaudRate = 19200
         _SerialPort.WriteTimeout = 1000
+        _SerialPort.ReadTimeout = 1000
         _SerialPort.WriteBufferSize = 1000
         ' Starts the port scan one second after load. The scan then repeats every second until a
         ' controller answers.
@@ -710,7 +712,12 @@ Public Class Main
 
             Next SoundCounter
 
-            ToolStripStatusLabel2.Text = "Sounds Downloaded Ok "
+            ' A command that fails drops the connection, and every later command is skipped.
+            If AIOconnected Then
+                ToolStripStatusLabel2.Text = "Sounds Downloaded Ok "
+            Else
+                ToolStripStatusLabel2.Text = "Sounds Not Downloaded "
+            End If
             ToolStripProgressBar1.Value = 0
 
 
@@ -803,10 +810,12 @@ Public Class Main
                 _SerialPort.Write(SendData, 0, 6)
             End If
 
-            ' Pumps the message loop until at least one reply byte has arrived. ReadAIO then takes
-            ' whatever is buffered at that moment.
+            ' Pumps the message loop until at least one reply byte has arrived, or fails after
+            ' ReadTimeout. ReadAIO then takes whatever is buffered at that moment.
+            Dim Deadline As Date = Now.AddMilliseconds(_SerialPort.ReadTimeout)
             Do While _SerialPort.BytesToRead = 0
                 Application.DoEvents()
+                If Now > Deadline Then Throw New TimeoutException()
             Loop
             'check to see if the data has been read back
             ReadAIO()
@@ -942,11 +951,13 @@ Public Class Main
 
                 'give the serial port time to output a response
                 Application.DoEvents()
-                ' Each chunk waits for a reply before the next is sent. A reply other than "!04Ok"
-                ' is only marked with an "x" in the debug output.
+                ' Each chunk waits for a reply, at most ReadTimeout, before the next is sent. A reply
+                ' other than "!04Ok" is only marked with an "x" in the debug output.
                 System.Threading.Thread.Sleep(5)
+                Dim Deadline As Date = Now.AddMilliseconds(_SerialPort.ReadTimeout)
                 Do While _SerialPort.BytesToRead = 0
                     Application.DoEvents()
+                    If Now > Deadline Then Throw New TimeoutException()
                 Loop
 
                 'check to see if the data has been read back
@@ -1027,9 +1038,11 @@ Public Class Main
             'Response will be 50mS
             System.Threading.Thread.Sleep(25)
             ' Pumps the message loop until at least one reply byte has arrived after the 25 ms
-            ' sleep.
+            ' sleep, or fails after ReadTimeout.
+            Dim Deadline As Date = Now.AddMilliseconds(_SerialPort.ReadTimeout)
             Do While _SerialPort.BytesToRead = 0
                 Application.DoEvents()
+                If Now > Deadline Then Throw New TimeoutException()
             Loop
 
             'check to see if the data has been read back

@@ -113,6 +113,15 @@ Public Class ControllerTests
     End Sub
 
     <Fact>
+    Public Sub AControllerThatStopsReplyingEndsTheUploadAsNotDownloaded()
+        Connect()
+        Process.Start("kill", "-STOP " & Started(1).Id).WaitForExit()
+        Upload(P.Form.DataGridView3, New Dictionary(Of Integer, String) From {{0, Sound("unanswered.snd", 300)}}, Sub() P.Form.CustomUpload.PerformClick())
+        Assert.Equal("Sounds Not Downloaded ", P.UI(Function() P.Form.ToolStripStatusLabel2.Text))
+        ProgramFixture.WaitFor(Function() Status() = "Not connected")
+    End Sub
+
+    <Fact>
     Public Sub DownloadEnglishPutsTheLanguageSoundsIntoSlots16To31()
         Connect()
         Dim One = Sound("english-one.snd", 600), White = Sound("english-white.snd", 300)
