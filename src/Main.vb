@@ -708,6 +708,7 @@ Public Class Main
                         'Exit the loop once the page that reached the end of file is written
                         If FileStream.Position >= FileStream.Length Then Exit For
                     Next PageCounter
+                    FileStream.Close()
                 End If
 
             Next SoundCounter
@@ -737,7 +738,7 @@ Public Class Main
 
     ''' <summary>
     ''' Sends the three-byte-address erase command for the sector at StartAddress and checks the
-    ''' first five characters of the reply.
+    ''' reply for "!04Ok" or "!04NOk".
     ''' </summary>
     Private Sub EraseSector(ByVal StartAddress As Integer)
         Dim ReadBack As String
@@ -830,7 +831,7 @@ Public Class Main
                 If cbShowDebugging.CheckState = CheckState.Checked Then
                     Messages.Text = Messages.Text & "-Ok"
                 End If
-            ElseIf ReadBack = "!04NOk" Then
+            ElseIf ReadBack & WiFiRxBuffer(5) = "!04NOk" Then
                 If cbShowDebugging.CheckState = CheckState.Checked Then
                     Messages.Text = Messages.Text & "-Fail"
                 End If
