@@ -115,6 +115,7 @@ Public Class ControllerTests
     <Fact>
     Public Sub AControllerThatStopsReplyingEndsTheUploadAsNotDownloaded()
         Connect()
+        ' Stopped, the stand-in keeps its end of the port open but answers nothing.
         Process.Start("kill", "-STOP " & Started(1).Id).WaitForExit()
         Upload(P.Form.DataGridView3, New Dictionary(Of Integer, String) From {{0, Sound("unanswered.snd", 300)}}, Sub() P.Form.CustomUpload.PerformClick())
         Assert.Equal("Sounds Not Downloaded ", P.UI(Function() P.Form.ToolStripStatusLabel2.Text))
