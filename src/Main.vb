@@ -262,16 +262,16 @@ Public Class Main
     ''' the expected reply.
     ''' </summary>
     Private Function FindComPort() As Boolean
-        Dim Counter As Integer
+        Dim PortNumber As Integer
         Dim Success As Boolean = False
 
         For Each sp As String In My.Computer.Ports.SerialPortNames
 
             'Reformat the serial port name to contain only the com port number
-            Counter = CInt(Microsoft.VisualBasic.Right(sp, sp.Length - 3))
+            PortNumber = CInt(Microsoft.VisualBasic.Right(sp, sp.Length - 3))
             ' The number comes from stripping the first three characters of the name, so "COM12"
             ' gives 12.
-            If InterrogateComport(Counter) = True Then
+            If InterrogateComport(PortNumber) = True Then
                 Success = True
                 Exit For
             End If
@@ -560,7 +560,7 @@ Public Class Main
         Dim SoundFile As String
         Dim NextByteHex As String
         Dim PageDump As String
-        Dim ByteCounter3 As Integer
+        Dim DumpColumn As Integer
 
 
         'Set pointer to first page
@@ -645,7 +645,7 @@ Public Class Main
                     For PageCounter = 0 To 47
 
 
-                        ByteCounter3 = 0
+                        DumpColumn = 0
 
                         'go from 0 to FF giving 256 bytes
                         For BytesRead = 0 To 255
@@ -678,12 +678,12 @@ Public Class Main
                                 End If
                             End If
 
-                            ByteCounter3 = ByteCounter3 + 1
+                            DumpColumn = DumpColumn + 1
                             ' Inserts a line break into the hex dump after every 15 positions.
-                            If ByteCounter3 = 15 Then
+                            If DumpColumn = 15 Then
                                 PageDump = PageDump & vbCrLf
 
-                                ByteCounter3 = 0
+                                DumpColumn = 0
                             End If
 
                         Next BytesRead
