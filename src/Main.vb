@@ -549,7 +549,7 @@ Public Class Main
     ''' has three 4096 byte sectors erased and is then written page by page, up to 48 pages of 256
     ''' bytes.
     ''' </summary>
-    Public Function DownloadData(ByVal StartSound As Integer, ByVal EndSound As Integer, ByVal FromTable As String, ByVal Offset As Integer)
+    Public Sub DownloadData(ByVal StartSound As Integer, ByVal EndSound As Integer, ByVal FromTable As String, ByVal Offset As Integer)
         Dim SoundCounter As Integer
         Dim Address As String
         Dim FileStream As Stream = Nothing
@@ -734,7 +734,7 @@ Public Class Main
             ' PortName and IsOpen checks.
             _SerialPort.Close()
         End Try
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Sends the three-byte-address erase command for the sector at StartAddress and checks the
