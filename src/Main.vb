@@ -438,7 +438,7 @@ Public Class Main
             If GridSaveDialog.FileName <> "" Then
 
                 FileOpen(1, GridSaveDialog.FileName, OpenMode.Output)
-                PrintLine(1, Application.ProductVersion.ToString & " #Sound Filenames File")
+                PrintLine(1, Application.ProductVersion & " #Sound Filenames File")
                 ' RowCount includes the grid's empty new-entry row. Subtracting 1 counts only the
                 ' real rows, and the loop below stops one row short of RowCount for the same
                 ' reason.
@@ -1170,7 +1170,7 @@ Public Class Main
             If GridSaveDialog.FileName <> "" Then
 
                 FileOpen(1, GridSaveDialog.FileName, OpenMode.Output)
-                PrintLine(1, Application.ProductVersion.ToString & " #Sound Filenames File")
+                PrintLine(1, Application.ProductVersion & " #Sound Filenames File")
                 PrintLine(1, DataGridView2.RowCount - 1)
 
                 For Row = 0 To DataGridView2.RowCount - 2
